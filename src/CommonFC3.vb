@@ -1,6 +1,24 @@
 Imports System.IO.Ports
 Imports System.Threading
 
+''' <summary>
+''' The identification reply (CMD_ID) names BOARD_TYPE's MINI or STANDARD, or no type.
+''' </summary>
+Public Enum BOARD_TYPE
+    NOTYPE = 0
+    MINI = 1
+    STANDARD = 2
+End Enum
+Public Enum GlobalDeviceStatus
+    DISCONNECTED = 0
+    CONNECTING = 1
+    CONNECTED = 2
+    ON_LINE = 2
+    COLLECTING_DATA = 3
+    ON_HOLD = 4
+    WAIT = 5
+End Enum
+
 Module CommonFC3
     Public Const DEBUG_LOG_FILENAME As String = "FC3Debug.log"
     Public Const DATA_LOG_FILENAME As String = "FC3.csv"
@@ -37,6 +55,7 @@ Module CommonFC3
     '
     ' Description	: command string 
     '         
+    Public Const VT_CR As String = vbCr                           ' command terminator
     Public Const CMD_SYNC As String = ":" & VT_CR                 ' SYNC 
     Public Const CMD_ReadData As String = ":12" & VT_CR           ' Read Data
     Public Const CMD_Debug As String = ":20" & VT_CR             ' Current message DEBUG
@@ -59,6 +78,22 @@ Module CommonFC3
     Public Const CMD_ALIVE As String = ":98" & VT_CR         ' Alive
     Public Const CMD_ID As String = ":99" & VT_CR             ' Identification
     Public Const CMD_RESETPIC As String = ":*" & VT_CR              '  Clear the buffer  
+    Public Function StrToByteArray(ByVal str As String) As Byte()
+        Return System.Text.Encoding.ASCII.GetBytes(str)
+    End Function
+
+    Public Sub DisplayException(ByVal moduleName As String, ByVal methodName As String, ByVal e As Exception)
+        MessageBox.Show("Exception: " & e.Message & vbCrLf & "Module: " & moduleName & vbCrLf & "Method: " & methodName, _
+                        "Unexpected Exception", MessageBoxButtons.OK)
+    End Sub
+
+    '
+    ' Description	: the program's data folder (debug log), created when missing
+    '
+    Public Function getdataDir() As String
+        Return IO.Directory.CreateDirectory(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "FC3")).FullName
+    End Function
+
     Public Function GetCMDTable() As Hashtable
 
         ' The keys are command codes without the terminator, except CMD_RESETPIC, whose key

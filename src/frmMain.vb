@@ -196,7 +196,7 @@ Public Class frmMain
         ' set Frequency Font 
         freqFont = setFont(reg.registryRead("Status", "FreqFont", "Terminator Two;48;0"))
 
-        freqColor = Color.FromArgb(reg.registryRead("Status", "FreqColor", 0))
+        freqColor = Color.FromArgb(reg.registryRead("Status", "FreqColor", Color.Black.ToArgb))
         backColor = Color.FromArgb(reg.registryRead("Status", "BackColor", SystemColors.Control.ToArgb))
 
         lblFrequency.Font = freqFont
@@ -208,7 +208,7 @@ Public Class frmMain
         'set Signal value and Volt Mode
         ' set VOLT Font 
         voltFont = setFont(reg.registryRead("Status", "VoltFont", "Terminator Two;48;0"))
-        voltColor = Color.FromArgb(reg.registryRead("Status", "VoltColor", 0))
+        voltColor = Color.FromArgb(reg.registryRead("Status", "VoltColor", Color.Black.ToArgb))
         ' Width is measured on "0.000", so a three-decimal reading fits and lblVoltMode can start
         ' right after it.
         Dim tamano As Size = TextRenderer.MeasureText("0.000", voltFont)
@@ -225,7 +225,7 @@ Public Class frmMain
 
         ' set Volt MODE
         voltModeFont = setFont(reg.registryRead("Status", "VoltModeFont", "Tahoma;16;0"))
-        voltModeColor = Color.FromArgb(reg.registryRead("Status", "VoltModeColor", 0))
+        voltModeColor = Color.FromArgb(reg.registryRead("Status", "VoltModeColor", Color.Black.ToArgb))
         lblVoltMode.Font = voltModeFont
         lblVoltMode.ForeColor = voltModeColor
         ' Example: lblVin.Top 100 and Height 58 with lblVoltMode.Height 26 give 100 + 29 - 13 =
@@ -236,7 +236,7 @@ Public Class frmMain
 
         'set Greope Box and channel number font
         channelFont = setFont(reg.registryRead("Status", "ChannelFont", "Tahoma;16;0"))
-        channelColor = Color.FromArgb(reg.registryRead("Status", "ChannelColor", 0))
+        channelColor = Color.FromArgb(reg.registryRead("Status", "ChannelColor", Color.Black.ToArgb))
         gbChannel.Font = channelFont
         gbChannel.ForeColor = channelColor
         gbChannel.BackColor = backColor
