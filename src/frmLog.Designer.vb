@@ -36,7 +36,6 @@ Partial Class frmLog
         Me.ClientSize = New System.Drawing.Size(600, 300)
         Me.Controls.Add(Me.lstLog)
         Me.Name = "frmLog"
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "FC3 Debug Log"
         Me.ResumeLayout(False)
 
