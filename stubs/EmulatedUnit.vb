@@ -153,14 +153,18 @@ Friend NotInheritable Class EmulatedUnit
             DevicePath = Nothing
             closeTerminal(master)
             master = -1
-            notify(notificationWindow, DBT_DEVICEREMOVECOMPLETE, path)
         Else
             openTerminal()
-            notify(notificationWindow, DBT_DEVICEARRIVAL, DevicePath)
+            path = DevicePath
         End If
-        For Each window As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            notify(window, DBT_DEVNODES_CHANGED, Nothing)
-        Next
+        Try
+            notify(notificationWindow, If(DevicePath Is Nothing, DBT_DEVICEREMOVECOMPLETE, DBT_DEVICEARRIVAL), path)
+            For Each window As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                notify(window, DBT_DEVNODES_CHANGED, Nothing)
+            Next
+        Catch ex As InvalidOperationException
+            ' A window of the program's UI threads opened or closed meanwhile.
+        End Try
     End Sub
 
     ''' <summary>

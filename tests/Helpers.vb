@@ -88,3 +88,18 @@ Public Class Helpers
         Next
     End Sub
 End Class
+
+' Each test starts from an empty registry and a plugged-in HF unit, and ends what it started.
+Public MustInherit Class ProgramTest
+
+    <SetUp>
+    Public Sub startClean()
+        reg.registryDelete(Nothing, Nothing)
+        Helpers.writeUnit()
+    End Sub
+
+    <TearDown>
+    Public Sub stopProgram()
+        Helpers.closeMain()
+    End Sub
+End Class

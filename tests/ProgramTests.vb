@@ -3,17 +3,7 @@ Imports H = FC3.Tests.Helpers
 ' The jobs of the program through frmMain, as the application framework starts it.
 <TestFixture>
 Public Class ProgramTests
-
-    <SetUp>
-    Public Sub startClean()
-        reg.registryDelete(Nothing, Nothing)
-        H.writeUnit()
-    End Sub
-
-    <TearDown>
-    Public Sub stopProgram()
-        H.closeMain()
-    End Sub
+    Inherits ProgramTest
 
     <Test>
     Public Sub ConnectsAndShowsTheUnitsReadings()

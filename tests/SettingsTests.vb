@@ -4,17 +4,7 @@ Imports H = FC3.Tests.Helpers
 ' the product IDs that the HID layer accepts.
 <TestFixture>
 Public Class SettingsTests
-
-    <SetUp>
-    Public Sub startClean()
-        reg.registryDelete(Nothing, Nothing)
-        H.writeUnit()
-    End Sub
-
-    <TearDown>
-    Public Sub stopProgram()
-        H.closeMain()
-    End Sub
+    Inherits ProgramTest
 
     <Test>
     Public Sub RegistryReadsDefaultsWritesAndDeletes()
@@ -79,7 +69,6 @@ Public Class SettingsTests
         Assert.That(H.waitFor(Function() Log.logWindow IsNot Nothing AndAlso Log.logWindow.lstLog.Items.Count >= 3))
         Assert.That(Log.logWindow.lstLog.Items.Cast(Of String).Any(Function(line) line.EndsWith("[INFO] FC3: unit [HF] CONNECTED.")))
         Assert.Greater(New IO.FileInfo(logFile).Length, logSize)
-        Log.flagDebug = False
     End Sub
 
     <Test>
