@@ -137,6 +137,7 @@ Public Class SerialHID
             transferInProgress = False
 
         Catch ex As Exception
+            transferInProgress = False
             DisplayException(MODULE_NAME, MethodInfo.GetCurrentMethod.Name, ex)
             Throw
         End Try
@@ -518,6 +519,8 @@ Public Class SerialHID
         End Try
 
         tmrReadTimeout.Stop()
+        ' A read that threw or could not start is over too, so the next poll may exchange again.
+        transferInProgress = False
         ' The buffer is Nothing when there is no valid handle or no input report, so callers must
         ' check success before indexing it.
         Return inputReportBuffer

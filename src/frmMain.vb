@@ -89,10 +89,11 @@ Public Class frmMain
             Case Else
                 Try
                     ' WM_DEVICECHANGE never reaches MyBase.WndProc. For every other message, an
-                    ' exception from default processing is discarded here.
+                    ' exception from default processing is reported the same way.
                     MyBase.WndProc(m)
                 Catch ex As Exception
-                    'Do Nothing 
+                    DisplayException(Me.Name, ex)
+                    Throw
                 End Try
         End Select
     End Sub
@@ -106,9 +107,11 @@ Public Class frmMain
             reg.registryWrite("Status", "MainPosX", Me.Location.X)
             reg.registryWrite("Status", "MainPosY", Me.Location.Y)
         End If
-        'Save Size of the mainForm
-        reg.registryWrite("Status", "MainWidth", Me.Size.Width)
-        reg.registryWrite("Status", "MainHeight", Me.Size.Height)
+        'Save Size of the mainForm, unless minimized: the last good one is kept as for the position
+        If Me.WindowState <> FormWindowState.Minimized Then
+            reg.registryWrite("Status", "MainWidth", Me.Size.Width)
+            reg.registryWrite("Status", "MainHeight", Me.Size.Height)
+        End If
         If Log.flagDebug Then
             Log.logTitle("FC3 program exit.")
             'wait for the frmLog unload...
