@@ -58,7 +58,7 @@ Public Class SerialHID
         ' The poll interval comes from the registry and defaults to 500 ms.
         tmrContinuousDataCollect.Interval = CType(registryRead("UsbPort", "DataCollect", 500), Double)
         AddHandler tmrContinuousDataCollect.Elapsed, AddressOf OnDataCollect
-        logMsg(0, "HID: data collect intervall mSec [" & tmrContinuousDataCollect.Interval.ToString & "].")
+        logMsg(LogLevel.INFO, "HID: data collect intervall mSec [" & tmrContinuousDataCollect.Interval.ToString & "].")
 
         ' This timer runs 5 s and only logs when it elapses.
         tmrReadTimeout = New System.Timers.Timer(5000)
@@ -163,7 +163,7 @@ Public Class SerialHID
 
         ' With this cleared, boardDetected returns NoBoard.
         myDeviceDetected = False
-        logMsg(4, "HID: communications closed.")
+        logMsg(LogLevel.ERROR, "HID: communications closed.")
     End Sub
 
     '
@@ -264,13 +264,13 @@ Public Class SerialHID
                             If ((MyHid.DeviceAttributes.VendorID = VENDOR_ID) And (checkProductID(MyHid.DeviceAttributes.ProductID))) Then
                                 myDeviceDetected = True
                                 myDevicePathName = devicePathNames(memberIndex)         ' Save the DevicePathName for OnDeviceChange().
-                                logMsg(0, "HID: FC3 unit board detected VID[&" & Hex(VENDOR_ID).PadLeft(4, "0"c) & "] PID[&" & Hex(MyHid.DeviceAttributes.ProductID).PadLeft(4, "0"c) & "][&" & Hex(MyHid.DeviceAttributes.VersionNumber).PadLeft(4, "0"c) & "].")
+                                logMsg(LogLevel.INFO, "HID: FC3 unit board detected VID[&" & Hex(VENDOR_ID).PadLeft(4, "0"c) & "] PID[&" & Hex(MyHid.DeviceAttributes.ProductID).PadLeft(4, "0"c) & "][&" & Hex(MyHid.DeviceAttributes.VersionNumber).PadLeft(4, "0"c) & "].")
                             Else
                                 myDeviceDetected = False
                                 hidHandle.Close()
                             End If
                         Else
-                            logMsg(4, "HID: Error in filling HIDD_ATTRIBUTES structure.")
+                            logMsg(LogLevel.ERROR, "HID: Error in filling HIDD_ATTRIBUTES structure.")
                             myDeviceDetected = False
                             hidHandle.Close()
                         End If
@@ -315,8 +315,8 @@ Public Class SerialHID
                         '
                         ' The device is a system mouse or keybaord the API can't access it not.
                         exclusiveAccess = True
-                        Log.logMsg(0, "HID: The device is a system [" & hidUsage & "].")
-                        Log.logMsg(0, "HID: Applications can access Feature reports only.")
+                        Log.logMsg(LogLevel.INFO, "HID: The device is a system [" & hidUsage & "].")
+                        Log.logMsg(LogLevel.INFO, "HID: Applications can access Feature reports only.")
                     Else
 
                         ' Create the FileStreams to be used to read and write to the device, using the hidHandle from CreateFile().
@@ -349,7 +349,7 @@ Public Class SerialHID
             Else
                 ' The device wasn't detected.
                 If (myDeviceDetected = False) Then
-                    Log.logMsg(3, "HID: FC3 unit board NOT FOUND.")
+                    Log.logMsg(LogLevel.WARNING, "HID: FC3 unit board NOT FOUND.")
                 End If
             End If
 
@@ -417,10 +417,10 @@ Public Class SerialHID
                         ' A failed send closes the stream and handle and clears myDeviceDetected,
                         ' so boardDetected reports NoBoard until FindTheHid runs again.
                         CloseCommunications()
-                        Log.logMsg(4, "HID: SWM unit failed to send command.")
+                        Log.logMsg(LogLevel.ERROR, "HID: SWM unit failed to send command.")
                     End If
                 Else
-                    Log.logMsg(4, "HID: doesn't have an Output report.")
+                    Log.logMsg(LogLevel.ERROR, "HID: doesn't have an Output report.")
                 End If
             End If
 
@@ -502,7 +502,7 @@ Public Class SerialHID
                         ' Report read
                     Else
                         ' Ther device didn't acknowledge the read request. Display the result.
-                        Log.logMsg(4, "HID: failed to read.")
+                        Log.logMsg(LogLevel.ERROR, "HID: failed to read.")
                     End If
                 Else
                     '
@@ -562,7 +562,7 @@ Public Class SerialHID
                 If (MyDeviceManagement.DeviceNameMatch(m, myDevicePathName)) Then
                     '
                     ' The device is attached
-                    Log.logMsg(0, "HID: SWM unit board detected.")
+                    Log.logMsg(LogLevel.INFO, "HID: SWM unit board detected.")
                 End If
 
             ElseIf (m.WParam.ToInt32 = DBT_DEVICEREMOVECOMPLETE) Then
@@ -571,7 +571,7 @@ Public Class SerialHID
                 If (MyDeviceManagement.DeviceNameMatch(m, myDevicePathName)) Then
                     '
                     ' The device was removed.
-                    Log.logMsg(0, "HID: SWM unit board removed.")
+                    Log.logMsg(LogLevel.INFO, "HID: SWM unit board removed.")
                     ' A removal only clears the flag; the stream and handle stay open until
                     ' ClosePort.
                     myDeviceDetected = False
@@ -580,7 +580,7 @@ Public Class SerialHID
                 '
                 ' The device tree has changed.
                 '
-                Log.logMsg(0, "HID: SWM unit board searching...")
+                Log.logMsg(LogLevel.INFO, "HID: SWM unit board searching...")
                 ' A device-tree change triggers a full search, which reopens the handles if the
                 ' board is found.
                 FindTheHid()
@@ -641,7 +641,7 @@ Public Class SerialHID
                 comBuffer = ReadInputReports(False)
 
                 If (success = False) Then
-                    logMsg(4, "HID: collect data ERROR device not connected.")
+                    logMsg(LogLevel.ERROR, "HID: collect data ERROR device not connected.")
                     Return
                 End If
 
@@ -662,11 +662,11 @@ Public Class SerialHID
                         System.Array.Copy(comBuffer, 1, comBufferRx, 0, bytesNr + 4)          'Add the data to the buffer
                         myThreadCompleteHex(comBufferRx)               ' receiving is completed
                     Else
-                        logMsg(4, "HID: collect data ERROR CR not found bytes received [" & bytesNr.ToString & "].")
+                        logMsg(LogLevel.ERROR, "HID: collect data ERROR CR not found bytes received [" & bytesNr.ToString & "].")
                         ' rx len KO
                     End If
                 Else    ' If it not, its not a frequency report
-                    logMsg(4, "HID: collect data ERROR ':' not found bytes received [" & bytesNr.ToString & "].")
+                    logMsg(LogLevel.ERROR, "HID: collect data ERROR ':' not found bytes received [" & bytesNr.ToString & "].")
                 End If
             End If
 
@@ -684,7 +684,7 @@ Public Class SerialHID
         ' it again. The early Returns above also skip this restart, so a failed send or read stops
         ' polling too.
         If comBuffer(3) = 0 And comBuffer(4) = 0 Then
-            logMsg(4, "HID: stop collecting data.")
+            logMsg(LogLevel.ERROR, "HID: stop collecting data.")
         Else
             tmrContinuousDataCollect.Start()
         End If
@@ -707,14 +707,14 @@ Public Class SerialHID
                 ' no subscribers; Raise checks for that.
                 Raise(dataFrequencyEvent, New Object() {Me, bufferRX})        ' Tell formMain that the data is complete
             Case Else                                                                                       ' Report ID not defined
-                logMsg(4, "HID: Wrong record type [" & bufferRX(1).ToString & "].")
+                logMsg(LogLevel.ERROR, "HID: Wrong record type [" & bufferRX(1).ToString & "].")
         End Select
     End Sub
 
     Private Sub OnReadTimeout(source As Object, e As ElapsedEventArgs)
         tmrReadTimeout.Stop()
 
-        Log.logMsg(4, "HID: timeout.")
+        Log.logMsg(LogLevel.ERROR, "HID: timeout.")
 
     End Sub
 

@@ -169,7 +169,7 @@ Public Class frmMain
         Else
             setOnLineLed(GlobalDeviceStatus.DISCONNECTED)
             enableButtons(False)
-            Log.logMsg(3, "FC3: unit NOT CONNECTED.")
+            Log.logMsg(LogLevel.WARNING, "FC3: unit NOT CONNECTED.")
         End If
 
 
@@ -287,7 +287,7 @@ Public Class frmMain
         setOnLineLed(GlobalDeviceStatus.DISCONNECTED)
         enableButtons(False)
         MsgBox("[" & status & "] Connection lost.", MsgBoxStyle.Exclamation, "FC3")
-        Log.logMsg(3, "FC3: unit NOT CONNECTED.")
+        Log.logMsg(LogLevel.WARNING, "FC3: unit NOT CONNECTED.")
     End Sub
 
     Private Sub updateFrequency(ByVal sender As Object, ByVal bufferRX() As Byte)
