@@ -614,8 +614,7 @@ Public Class SerialHID
                     Return frontEndType.TWO_CH
                 End If
             End If
-            ' Nothing converts to 0 for an Integer, which is frontEndType.NoBoard.
-            Return Nothing
+            Return frontEndType.NoBoard
         End Get
     End Property
 

@@ -139,7 +139,7 @@ Public Class frmMain
         'update or create a new file registry
         updateRegistry()
         ' Debug log file
-        Log.debugLogFileName = reg.registryRead("Main", "DebugLogPath", getdataDir()) + "\" + "FC3Debug.log"
+        Log.debugLogFileName = reg.registryRead("Main", "DebugLogPath", getdataDir()) + "\" + DEBUG_LOG_FILENAME
 
         If Log.flagDebug And reg.registryRead("Main", "EnableDebugLog", False) Then
             frmLog.Show()
@@ -276,7 +276,7 @@ Public Class frmMain
             Exit Sub
         End If
 
-        RxData = frmConnectCounter.sendAndReceiveBuffer(":32" & vbCr, 9)
+        RxData = frmConnectCounter.sendAndReceiveBuffer(CMD_ReadFreqOffset, 9)
         freqOffset(0) = BitConverter.ToInt32(RxData, 1)
         freqOffset(1) = BitConverter.ToInt32(RxData, 5)
     End Sub
@@ -535,23 +535,23 @@ Public Class frmMain
         ' set USERDB registry key 
         If InStr(filename, "_HF", CompareMethod.Text) > 0 Then
             reg.registryKeyValue = "Software\BrareVik\FC3HF\"
-            CommonFC3.ProductID(0) = &HFE03US
+            CommonFC3.ProductID(0) = PRODUCT_ID_HF
 
         ElseIf InStr(filename, "_VHF", CompareMethod.Text) > 0 Then
             reg.registryKeyValue = "Software\BrareVik\FC3VHF\"
-            CommonFC3.ProductID(0) = &HFE04US
+            CommonFC3.ProductID(0) = PRODUCT_ID_VHF
         ElseIf InStr(filename, "_2CH", CompareMethod.Text) > 0 Then
 
             reg.registryKeyValue = "Software\BrareVik\FC32CH\"
-            CommonFC3.ProductID(0) = &HFE06US
+            CommonFC3.ProductID(0) = PRODUCT_ID_2CH
 
         Else
             ' A file name without a variant suffix uses a shared key and accepts all three product
             ' IDs.
             reg.registryKeyValue = "Software\BrareVik\FC3\"
-            CommonFC3.ProductID(0) = &HFE03US
-            CommonFC3.ProductID(1) = &HFE04US
-            CommonFC3.ProductID(2) = &HFE06US
+            CommonFC3.ProductID(0) = PRODUCT_ID_HF
+            CommonFC3.ProductID(1) = PRODUCT_ID_VHF
+            CommonFC3.ProductID(2) = PRODUCT_ID_2CH
         End If
     End Sub
 
@@ -585,13 +585,13 @@ Public Class frmMain
     Private Sub btnChangeVolt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangeVolt.Click
         ' The display is not changed here; the new unit shows when updateFrequency gets the next
         ' frame.
-        frmConnectCounter.sendCMD(":23" & vbCr)
+        frmConnectCounter.sendCMD(CMD_ChangeVolt)
 
     End Sub
 
     Public Sub btnPrescaler_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrescaler.Click
 
-        frmConnectCounter.sendCMD(":22" & vbCr)
+        frmConnectCounter.sendCMD(CMD_ChangeChannel)
     End Sub
 
 
