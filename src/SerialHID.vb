@@ -202,11 +202,8 @@ Public Class SerialHID
     Private Function checkProductID(pid As String) As Boolean
         Dim indx As Integer
 
-        Dim indxPID0 As Integer = 0
-        Dim indxPID1 As Integer = ProductID.GetLength(0) - 1
-
         ' This is a linear search; the first matching entry in ProductID returns True.
-        For indx = indxPID0 To indxPID1
+        For indx = 0 To ProductID.GetLength(0) - 1
             If pid = ProductID(indx) Then
                 Return True
             End If
@@ -470,7 +467,6 @@ Public Class SerialHID
                         '
                         ' Receive an InputReport via an interrupt transfer.
                         '
-                        Dim currentAsyncResult As IAsyncResult = Nothing
                         transferInProgress = True
 
                         '
@@ -649,7 +645,7 @@ Public Class SerialHID
                     ' The frame length sits in bytes 3 (low) and 4 (high), counted from index 1
                     ' because index 0 is the report ID. For example, bytes 3=3 and 4=0 give
                     ' bytesNr = 3*2+1 = 7, so the CR must be at index 11.
-                    bytesNr = (CInt((comBuffer(3) + (comBuffer(4) * 256))) * 2) + 1
+                    bytesNr = ((comBuffer(3) + comBuffer(4) * 256) * 2) + 1
                     If comBuffer(bytesNr + 4) = 13 Then             'If the last one is CR 13 then go ahead                
                         ' ReDim with upper bound bytesNr+3 gives bytesNr+4 elements, which is
                         ' exactly the span copied next. In the example that is 11 bytes, taken

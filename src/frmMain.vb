@@ -307,10 +307,10 @@ Public Class frmMain
         fc3Volt = BitConverter.ToInt32(bufferRX, 8)
         ' Example: a raw level of 1234 displays as 1.234.
         fc3Volt = fc3Volt / 1000
-        fc3Mode = Val(bufferRX(12))
-        fc3VoltMode = Val(bufferRX(13))
+        fc3Mode = bufferRX(12)
+        fc3VoltMode = bufferRX(13)
         ' Example: byte 16 = 16 and byte 17 = 2 give 2*256+16 = 528.
-        fc3PreScaler = Val(bufferRX(17)) * 256 + Val(bufferRX(16))
+        fc3PreScaler = bufferRX(17) * 256 + bufferRX(16)
 
         freq2Display = Format(fc3Value, "###,###,##0")
         'set the corret value for the step and show group box text
